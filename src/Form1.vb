@@ -86,6 +86,23 @@ Public Class NewProgressBar
     Private m_MarqueeIncrement As Integer
     Private m_DrawBlendShadow As Boolean
 
+    Public Sub New()
+        SetStyle(ControlStyles.UserPaint, True)
+        Position2 = 0.5F
+        Position3 = 1.0F
+        t = New Timer
+        AddHandler t.Tick, AddressOf t_Tick
+        t.Start()
+    End Sub
+
+    '[Move the marquee MarqueeIncrement to the right on each tick, starting again at the left past the right end]
+    Private Sub t_Tick(ByVal sender As Object, ByVal e As EventArgs)
+        Dim x As Single = _rec.X + MarqueeIncrement
+        If x > Width Then x = 0
+        _rec = New RectangleF(x, 0, MarqueeWidth, Height)
+        Invalidate()
+    End Sub
+
     'Declare properties 
     Public Property Percentage() As Integer
         Get
@@ -274,7 +291,7 @@ Public Class NewProgressBar
                 End Using
 
             End If
-        Else
+        ElseIf Not _rec.IsEmpty Then
 
             Using brush1 As New LinearGradientBrush(_rec, Color.Green, Color.Red, 0.0F)
                 Dim cb As New ColorBlend
