@@ -101,7 +101,10 @@ Public Class UpdaterTests
     Private Shared Function BlueColumns(bar As NewProgressBar) As List(Of Integer)
         Using picture As New Bitmap(bar.Width, bar.Height)
             bar.DrawToBitmap(picture, New Rectangle(0, 0, bar.Width, bar.Height))
-            Return Enumerable.Range(0, bar.Width).Where(Function(x) picture.GetPixel(x, bar.Height \ 2).B > 200 AndAlso picture.GetPixel(x, bar.Height \ 2).R < 100).ToList()
+            Return Enumerable.Range(0, bar.Width).Where(Function(x)
+                                                            Dim pixel = picture.GetPixel(x, bar.Height \ 2)
+                                                            Return pixel.B > 200 AndAlso pixel.R < 100
+                                                        End Function).ToList()
         End Using
     End Function
 
