@@ -54,10 +54,12 @@ Public Class Form1
     End Sub
 
     Private Sub downloader_DownloadFileCompleted(ByVal sender As Object, ByVal e As System.ComponentModel.AsyncCompletedEventArgs) Handles downloader.DownloadFileCompleted
-        Process.Start(Application.StartupPath & "\CidUpdater.exe")
-        IO.File.Delete(Application.StartupPath & "\Cid.updater")
-        If My.Computer.FileSystem.FileExists("data") = True Then
-            My.Computer.FileSystem.DeleteFile("data")
+        If e.Error Is Nothing AndAlso Not e.Cancelled Then
+            Process.Start(Application.StartupPath & "\CidUpdater.exe")
+            IO.File.Delete(Application.StartupPath & "\Cid.updater")
+            If My.Computer.FileSystem.FileExists("data") = True Then
+                My.Computer.FileSystem.DeleteFile("data")
+            End If
         End If
 
         Me.Close()

@@ -61,7 +61,6 @@ Public Class UpdaterTests
         Dim folder = Path.Combine(Path.GetTempPath(), Path.GetRandomFileName())
         Dim served = Path.Combine(folder, "www", "Release", "UPDATE", "UPDATE_VERSION.exe")
         Directory.CreateDirectory(Path.GetDirectoryName(served))
-        File.Copy(Path.Combine(built, "UPDATE_VERSION.exe"), served)
         Dim app = Directory.CreateDirectory(Path.Combine(folder, "app")).FullName
         For Each file In Directory.GetFiles(built, "Updater.exe*").Concat(Directory.GetFiles(built, "System.*.dll"))
             IO.File.Copy(file, Path.Combine(app, Path.GetFileName(file)))
@@ -77,6 +76,12 @@ Public Class UpdaterTests
         Dim updater As Process = Nothing
         Try
             Assert.True(server.StandardOutput.ReadLineAsync().Wait(10000))
+            ' Not served yet: the download fails, so the marker and data stay for the next try
+            updater = Mono(app, "http://127.0.0.1:" & port & "/", "Updater.exe")
+            Assert.True(updater.WaitForExit(60000))
+            Assert.True(File.Exists(Path.Combine(app, "Cid.updater")))
+            Assert.True(File.Exists(Path.Combine(app, "data")))
+            File.Copy(Path.Combine(built, "UPDATE_VERSION.exe"), served)
             updater = Mono(app, "http://127.0.0.1:" & port & "/", "Updater.exe")
             Assert.True(updater.WaitForExit(60000))
             Dim output = updater.StandardOutput.ReadToEndAsync()
