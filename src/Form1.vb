@@ -254,12 +254,12 @@ Public Class NewProgressBar
     Protected Overrides Sub OnPaint(ByVal e As System.Windows.Forms.PaintEventArgs)
 
 
-        Dim rec As System.Drawing.Rectangle = e.ClipRectangle
+        Dim rec As System.Drawing.Rectangle = ClientRectangle
 
 
         rec.Width = CInt(rec.Width * (CDbl(Value) / Maximum)) - 4
         If ProgressBarRenderer.IsSupported Then
-            ProgressBarRenderer.DrawHorizontalBar(e.Graphics, e.ClipRectangle)
+            ProgressBarRenderer.DrawHorizontalBar(e.Graphics, ClientRectangle)
         Else
             e.Graphics.DrawRectangle(Pens.Gray, 0, 0, Width, Height)
         End If
@@ -267,7 +267,7 @@ Public Class NewProgressBar
 
         If Style <> ProgressBarStyle.Marquee Then
 
-            Using brush1 As New LinearGradientBrush(e.ClipRectangle, Color.Green, Color.Red, 0.0F)
+            Using brush1 As New LinearGradientBrush(ClientRectangle, Color.Green, Color.Red, 0.0F)
                 Dim cb As New ColorBlend
                 cb.Colors = New Color() {Color1, Color2, Color3}
                 cb.Positions = New Single() {Position1, Position2, Position3}
@@ -277,7 +277,7 @@ Public Class NewProgressBar
 
 
             '[Gradient for inner rectangle with alpha blending Paint shining effect On progress bar] 
-            Using brush2 As New LinearGradientBrush(e.ClipRectangle, Color.FromArgb(147, 255, 255, 255), Color.FromArgb(0, 255, 255, 255), LinearGradientMode.Vertical)
+            Using brush2 As New LinearGradientBrush(ClientRectangle, Color.FromArgb(147, 255, 255, 255), Color.FromArgb(0, 255, 255, 255), LinearGradientMode.Vertical)
                 Dim cb As New ColorBlend
                 cb.Colors = New Color() {Color.FromArgb(40, 255, 255, 255), Color.FromArgb(147, 255, 255, 255), Color.FromArgb(40, 255, 255, 255), Color.FromArgb(0, 255, 255, 255)}
                 cb.Positions = New Single() {0.0F, 0.12F, 0.39F, 1.0F}
