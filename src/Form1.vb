@@ -257,7 +257,7 @@ Public Class NewProgressBar
         Dim rec As System.Drawing.Rectangle = ClientRectangle
 
 
-        rec.Width = CInt(rec.Width * (CDbl(Value) / Maximum)) - 4
+        rec.Width = CInt(rec.Width * (Value / Maximum)) - 4
         If ProgressBarRenderer.IsSupported Then
             ProgressBarRenderer.DrawHorizontalBar(e.Graphics, ClientRectangle)
         Else
@@ -289,7 +289,7 @@ Public Class NewProgressBar
             If ShowText Then
                 Using objBrush As New SolidBrush(ForeColor)
                     Dim fSize As SizeF = e.Graphics.MeasureString(Percentage.ToString & " " & "%", Font)
-                    e.Graphics.DrawString(Percentage.ToString & " " & "%", Font, objBrush, New PointF((CSng(Width) - fSize.Width) / 2.0F, (CSng(Height) - fSize.Height) / 2.0F))
+                    e.Graphics.DrawString(Percentage.ToString & " " & "%", Font, objBrush, New PointF((Width - fSize.Width) / 2.0F, (Height - fSize.Height) / 2.0F))
                 End Using
 
             End If
